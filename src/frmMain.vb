@@ -51,6 +51,10 @@ Public Class frmMain
         Public speed As Double
     End Structure
 
+    Private Direct3D_Device As Device
+    Private fonty As Microsoft.DirectX.Direct3D.Font
+    Private fontyfrag As Microsoft.DirectX.Direct3D.Font
+
     Private Display_Mode As DisplayMode
     ''' <summary>
     ''' Evaluated while snowparticle still has two slots, so this starts at 1.
@@ -509,6 +513,80 @@ Public Class frmMain
         pcscreentofill += (targetpcscreentofill - pcscreentofill) / mySettings.evaporation
         ' Cycles through 0 to 509.
         tocoloregg = (tocoloregg + 1) Mod 510
+    End Sub
+
+    Private Sub tmrRender_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+        Direct3D_Device.Clear(ClearFlags.Target, System.Drawing.Color.Black, 1.0F, 0)
+        Direct3D_Device.BeginScene()
+        Direct3D_Device.VertexFormat = CustomVertex.TransformedColored.Format
+
+        ' The pile may stand as high as the fill fraction of the screen's height.
+        currentMaxY = CInt(Display_Mode.Height * (1 - pcscreentofill))
+
+        Dim flakes(numberofsnows) As CustomVertex.TransformedColored
+        For i As Integer = 0 To numberofsnows
+            With snowparticle(i)
+                .y += .s
+                ' Each pixel fallen moves the flake sideways by its offset.
+                .x += .ox * .s
+                Dim column As Integer = CInt(Floor(.x))
+                If mySettings.doesLay And column >= 0 And column <= maxY.Length - 1 AndAlso .y >= maxY(column) Then
+                    ' The flake settles on the lowest column within snowSmoothness of where it
+                    ' landed, and the pile there rises by one pixel up to currentMaxY.
+                    Dim lowest As Integer = column
+                    For nx As Integer = Max(0, column - mySettings.snowSmoothness) To Min(maxY.Length - 1, column + mySettings.snowSmoothness)
+                        If maxY(nx) > maxY(lowest) Then lowest = nx
+                    Next
+                    If maxY(lowest) > currentMaxY Then maxY(lowest) -= 1
+                    resetParticle(i)
+                    Resets += 1
+                ElseIf .y > Display_Mode.Height Then
+                    resetParticle(i)
+                    Resets += 1
+                End If
+                ' c is an RGB() value with red in the low byte, the device takes ARGB.
+                flakes(i) = New CustomVertex.TransformedColored(.x, .y, 0, 1, ColorTranslator.FromOle(.c).ToArgb())
+            End With
+        Next
+        Direct3D_Device.DrawUserPrimitives(PrimitiveType.PointList, numberofsnows + 1, flakes)
+
+        If mySettings.doesLay Then
+            ' Columns above currentMaxY melt back toward it, then each column is one line down to
+            ' the bottom.
+            For x As Integer = 0 To maxY.Length - 1
+                If maxY(x) < currentMaxY Then maxY(x) += 1
+            Next
+            For x As Integer = 0 To Display_Mode.Width - 1
+                stationarylines(2 * x) = New CustomVertex.TransformedColored(x, maxY(x), 0, 1, Color.White.ToArgb())
+                stationarylines(2 * x + 1) = New CustomVertex.TransformedColored(x, Display_Mode.Height, 0, 1, Color.White.ToArgb())
+            Next
+            Direct3D_Device.DrawUserPrimitives(PrimitiveType.LineList, Display_Mode.Width, stationarylines)
+        End If
+
+        If mySettings.showText Then
+            ' The greeting's level rises from 0 to 255 and falls back as tocoloregg runs to 509.
+            Dim level As Integer = tocoloregg
+            If level > 255 Then level = 510 - level
+            rectfrag.Location = New Point((Display_Mode.Width - rectfrag.Width) \ 2, (Display_Mode.Height - rectfrag.Height) \ 2)
+            fontyfrag.DrawText(Nothing, textfrag, rectfrag, DrawTextFormat.NoClip, If(eeggcolorrain, Color.FromArgb(level, 0, 0), Color.FromArgb(level, level, level)))
+        End If
+
+        framecount += 1
+        If Now.Ticks - ticks >= TimeSpan.TicksPerSecond Then
+            fps = framecount
+            framecount = 0
+            ticks = Now.Ticks
+        End If
+        If mySettings.displayFPS Then
+            fonty.DrawText(Nothing, "FPS: " & fps, rect, DrawTextFormat.NoClip, Color.White)
+        End If
+        If mySettings.debug Then
+            debugText = getDebug()
+            fonty.DrawText(Nothing, debugText, New Rectangle(rect.X, rect.Y + 15, 0, 0), DrawTextFormat.NoClip, Color.White)
+        End If
+
+        Direct3D_Device.EndScene()
+        Direct3D_Device.Present()
     End Sub
 
     Private Sub frmMain_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
