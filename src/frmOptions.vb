@@ -80,7 +80,7 @@ Public Class frmOptions
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
     End Sub
 
-    Private Sub sDoesLay_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub sDoesLay_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles sDoesLay.CheckedChanged
         sSnowSmoothness.Enabled = sDoesLay.Checked
         sEvaporation.Enabled = sDoesLay.Checked
         sMinimumHeight.Enabled = sDoesLay.Checked
