@@ -92,7 +92,7 @@ Public Class frmOptions
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        System.Diagnostics.Process.Start("http://www.flakeworks.example/?utm_source=software&utm_medium=link&utm_campaign=snow")
+        OpenInBrowser("http://www.flakeworks.example/?utm_source=software&utm_medium=link&utm_campaign=snow")
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -203,6 +203,18 @@ Public Class frmOptions
     End Sub
 
     Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblNewVersion.LinkClicked
-        System.Diagnostics.Process.Start("http://www.flakeworks.example/snow.html?utm_source=software&utm_medium=link&utm_campaign=snow")
+        OpenInBrowser("http://www.flakeworks.example/snow.html?utm_source=software&utm_medium=link&utm_campaign=snow")
+    End Sub
+
+    ''' <summary>
+    ''' Mono on Linux no longer hands a URL given to Process.Start on to the desktop, so there the
+    ''' desktop's xdg-open gets it.
+    ''' </summary>
+    Private Sub OpenInBrowser(ByVal url As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", url)
+        Else
+            System.Diagnostics.Process.Start(url)
+        End If
     End Sub
 End Class
