@@ -90,7 +90,7 @@ Module UI
     End Function
 
     Public Function StartProgram(ByVal exe As String, ByVal args As String) As Process
-        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ " & args) With {.UseShellExecute = False})
+        Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ " & args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
     End Function
 
     Public Function Xdotool(ByVal args As String) As String
