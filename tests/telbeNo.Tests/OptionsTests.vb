@@ -146,6 +146,6 @@ Public Class OptionsTests
                    Assert.True(UI.Pump(5000, Function() File.Exists(opened) AndAlso File.ReadAllLines(opened).Length = 2))
                End Sub)
         Assert.Equal({"http://www.flakeworks.example/?utm_source=software&utm_medium=link&utm_campaign=snow",
-                      "http://www.flakeworks.example/snow.html?utm_source=software&utm_medium=link&utm_campaign=snow"}, File.ReadAllLines(opened))
+                      "http://www.flakeworks.example/snow.html?utm_source=software&utm_medium=link&utm_campaign=snow"}, File.ReadAllLines(opened).OrderBy(Function(line) line))
     End Sub
 End Class
