@@ -128,6 +128,8 @@ Public MustInherit Class FormTest
         UI.Run(Sub()
                    telbeNo.My.MyProject.Forms.frmOptions = Nothing
                    telbeNo.My.MyProject.Forms.frmMain = Nothing
+                   ' Lets the windows go from the screen before the next test looks at it.
+                   UI.Pump(200)
                End Sub)
     End Sub
 End Class
