@@ -93,6 +93,17 @@ Module UI
         Return Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ " & args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
     End Function
 
+    ''' <summary>Runs the built program for the test, and ends it if the test leaves it running.</summary>
+    Public Sub WithProgram(ByVal args As String, ByVal test As Action(Of Process))
+        Using program As Process = StartProgram("telbeNo.exe", args)
+            Try
+                test(program)
+            Finally
+                If Not program.HasExited Then program.Kill()
+            End Try
+        End Using
+    End Sub
+
     Public Function Xdotool(ByVal args As String) As String
         Using p As Process = Process.Start(New ProcessStartInfo("timeout", "20 xdotool " & args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim output As String = p.StandardOutput.ReadToEnd()
