@@ -530,7 +530,8 @@ Public Class frmMain
                 ' Each pixel fallen moves the flake sideways by its offset.
                 .x += .ox * .s
                 Dim column As Integer = CInt(Floor(.x))
-                If mySettings.doesLay And column >= 0 And column <= maxY.Length - 1 AndAlso .y >= maxY(column) Then
+                Dim landed As Boolean = mySettings.doesLay And column >= 0 And column <= maxY.Length - 1 AndAlso .y >= maxY(column)
+                If landed Then
                     ' The flake settles on the lowest column within snowSmoothness of where it
                     ' landed, and the pile there rises by one pixel up to currentMaxY.
                     Dim lowest As Integer = column
@@ -538,9 +539,8 @@ Public Class frmMain
                         If maxY(nx) > maxY(lowest) Then lowest = nx
                     Next
                     If maxY(lowest) > currentMaxY Then maxY(lowest) -= 1
-                    resetParticle(i)
-                    Resets += 1
-                ElseIf .y > Display_Mode.Height Then
+                End If
+                If landed Or .y > Display_Mode.Height Then
                     resetParticle(i)
                     Resets += 1
                 End If
