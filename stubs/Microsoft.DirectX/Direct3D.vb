@@ -62,8 +62,10 @@ Namespace Microsoft.DirectX.Direct3D
     End Class
 
     Public NotInheritable Class Manager
+        ' Like most machines, this one has the hardware device only: the reference rasterizer
+        ' comes with the DirectX SDK.
         Public Shared Function CheckDeviceType(ByVal adapter As Integer, ByVal checkType As DeviceType, ByVal displayFormat As Format, ByVal backBufferFormat As Format, ByVal windowed As Boolean) As Boolean
-            Return [Enum].IsDefined(GetType(Format), displayFormat) AndAlso [Enum].IsDefined(GetType(Format), backBufferFormat)
+            Return checkType = DeviceType.Hardware AndAlso [Enum].IsDefined(GetType(Format), displayFormat) AndAlso [Enum].IsDefined(GetType(Format), backBufferFormat)
         End Function
     End Class
 

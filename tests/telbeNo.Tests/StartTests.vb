@@ -10,7 +10,9 @@ Public Class StartTests
     <Fact>
     Public Sub NoArgumentOpensTheSnowWindowAndEscapeQuits()
         UI.WithProgram("", Sub(program)
-                               UI.Xdotool("key --window " & UI.Xdotool(FindSnowWindow) & " Escape")
+                               Dim window As String = UI.Xdotool(FindSnowWindow)
+                               Assert.NotEqual("", window)
+                               UI.Xdotool("key --window " & window & " Escape")
                                Assert.True(program.WaitForExit(10000))
                            End Sub)
     End Sub
