@@ -338,11 +338,15 @@ Public Class frmMain
 
         init2d = False
         '** create the d3d device **
-        Direct3D_Device = New Device(0, _
-                                    DeviceType.Hardware, _
-                                    hwnd, _
-                                    CreateFlags.SoftwareVertexProcessing, _
-                                    New PresentParameters() {Direct3D_Window})
+        Try
+            Direct3D_Device = New Device(0, _
+                                        DeviceType.Hardware, _
+                                        hwnd, _
+                                        CreateFlags.SoftwareVertexProcessing, _
+                                        New PresentParameters() {Direct3D_Window})
+        Catch ex As Exception
+            Exit Function
+        End Try
 
 
         If Direct3D_Device IsNot Nothing Then init2d = True
