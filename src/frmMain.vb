@@ -283,7 +283,7 @@ Public Class frmMain
         'we just test for that
         Try
             If (Not (Manager.CheckDeviceType(0, DeviceType.Hardware, Display_Mode.Format, Display_Mode.Format, False))) Then
-                If Not ScreenSaverMode And previewHwnd <> IntPtr.Zero Then
+                If Not ScreenSaverMode And previewHwnd = IntPtr.Zero Then
                     MessageBox.Show("Your video card doesn't support this screen resolution or capabilities needed for caldenia.co.uk Snow." & vbCrLf & vbCrLf & "Ensure you have correct Video Drivers installed with D3D support." & vbCrLf & vbCrLf & "If reporting a bug, please include this error code: " & My.Computer.Screen.Bounds.Width & "x" & My.Computer.Screen.Bounds.Height & "@" & Display_Mode.Format.ToString & "-ChkDevNotOk", "caldenia.co.uk Snow 2011", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
                 suicide()
