@@ -435,6 +435,7 @@ Public Class frmMain
         ' even if the text is still too wide.
         While rectfrag.Width > Display_Mode.Width And fontsize > 1
             fontsize -= 1
+            fontyfrag.Dispose()
             fontyfrag = New Microsoft.DirectX.Direct3D.Font(Direct3D_Device, New System.Drawing.Font("Arial", fontsize, FontStyle.Bold))
             rectfrag = fontyfrag.MeasureString(Nothing, textfrag, DrawTextFormat.SingleLine, System.Drawing.Color.Black)
         End While
