@@ -396,6 +396,8 @@ Public Class frmMain
             mySettings.debug = False
         End If
 
+        ' Settling snow keeps the cap of one flake per pixel that InitDirectX sets.
+        If mySettings.doesLay Then mySettings.snowAmount = Min(mySettings.snowAmount, Display_Mode.Height * Display_Mode.Width)
         ' The array has snowAmount+1 slots, and numberofsnows holds the last index, not a count.
         ReDim snowparticle(mySettings.snowAmount)
         numberofsnows = mySettings.snowAmount
