@@ -65,13 +65,10 @@ Public Class frmOptions
     ''' If the request is cancelled or fails, the link stays hidden.
     ''' </summary>
     Public Sub DownloadStringCallback(ByVal sender As Object, ByVal e As DownloadStringCompletedEventArgs)
-        Dim tmp As String
-
         ' If the request was not canceled and did not throw 
         ' an exception, dayplay the result in the UI.
         If (Not e.Cancelled AndAlso e.Error Is Nothing) Then
-            tmp = CStr(e.Result)
-            If tmp <> "current" Then
+            If e.Result <> "current" Then
                 lblNewVersion.Visible = True
             End If
         End If
