@@ -51,13 +51,13 @@ Public Class frmOptions
         sWaviness_Scroll(Me, Nothing)
 
         Using client As WebClient = New WebClient
-            Dim uriString As Uri
+            Dim versionUri As Uri
 
             ' The server is sent this build's version. Any reply other than "current" shows the
             ' update link.
-            uriString = New Uri("http://www.flakeworks.example/ajax/version.php?software=snow2011&version=" & Application.ProductVersion.ToString)
+            versionUri = New Uri("http://www.flakeworks.example/ajax/version.php?software=snow2011&version=" & Application.ProductVersion.ToString)
             AddHandler client.DownloadStringCompleted, New DownloadStringCompletedEventHandler(AddressOf DownloadStringCallback)
-            client.DownloadStringAsync(uriString)
+            client.DownloadStringAsync(versionUri)
         End Using
 
     End Sub
