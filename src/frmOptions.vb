@@ -199,7 +199,7 @@ Public Class frmOptions
         ToolTip1.SetToolTip(sSpeed, sSpeed.Value.ToString)
     End Sub
 
-    Private Sub LinkLabel2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblNewVersion.LinkClicked
+    Private Sub lblNewVersion_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblNewVersion.LinkClicked
         OpenInBrowser("http://www.flakeworks.example/snow.html?utm_source=software&utm_medium=link&utm_campaign=snow")
     End Sub
 
