@@ -600,9 +600,9 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
-        Static mx As Integer
+        Static mouseX As Integer
         Static mouseY As Integer
-        Static mc As Integer
+        Static moveCount As Integer
 
         ' Any pressed button closes the screensaver at once.
         If Not (e.Button = Windows.Forms.MouseButtons.None) And ScreenSaverMode Then
@@ -611,13 +611,13 @@ Public Class frmMain
 
         ' Only moves that change both X and Y are counted. The seventh such move closes the
         ' screensaver, so small jitter is ignored.
-        If Not mx = e.X And Not mouseY = e.Y Then
-            If ScreenSaverMode And mc > 5 Then
+        If Not mouseX = e.X And Not mouseY = e.Y Then
+            If ScreenSaverMode And moveCount > 5 Then
                 CloseAll()
             End If
-            mc = mc + 1
+            moveCount = moveCount + 1
         End If
-        mx = e.X
+        mouseX = e.X
         mouseY = e.Y
     End Sub
 
