@@ -55,7 +55,7 @@ Public Class frmOptions
 
             ' The server is sent this build's version. Any reply other than "current" shows the
             ' update link.
-            versionUri = New Uri("http://www.flakeworks.example/ajax/version.php?software=snow2011&version=" & Application.ProductVersion.ToString)
+            versionUri = New Uri("http://www.flakeworks.example/ajax/version.php?software=snow2011&version=" & Application.ProductVersion)
             AddHandler client.DownloadStringCompleted, New DownloadStringCompletedEventHandler(AddressOf DownloadStringCallback)
             client.DownloadStringAsync(versionUri)
         End Using
